@@ -29,6 +29,10 @@ Module TransferFunctions
     ''' </summary>
     Private RegisterType As Byte
     Private TransferData_List As New List(Of TransferData)
+    ''' <summary>
+    ''' The editor's lines that the transfer list was last built from.
+    ''' </summary>
+    Friend RTB_Lines As String()
 
     ''' <summary>
     ''' Makes two passes over the script. The first reads the settings, so the section selector is
@@ -314,6 +318,13 @@ Module TransferFunctions
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Writes the constant as one register, for register type 4 as the cycle does for slots.
+    ''' </summary>
+    Friend Sub Modbus_ImmediateToModbus(r As TransferData)
+        If r.RegisterType = 4 Then ModBus_WriteRegister(r.Device, r.Address, 1, {CShort(r.ImmediateValue)})
+    End Sub
+
     Friend Sub Statistics_Update()
         ' get exchanged ModBus packets
         If ModBus.SentPackets = 0 Then
@@ -422,6 +433,7 @@ Module TransferFunctions
         SetLastError:=True)>
     Private Function timeEndPeriod(uPeriod As Integer) As Integer
     End Function
+    Friend OperatingSystemIsWindows As Boolean = (Environment.OSVersion.Platform = PlatformID.Win32NT)
     Private Sub SchedulerMaxPrecision()
         If OperatingSystemIsWindows Then
             timeBeginPeriod(1)

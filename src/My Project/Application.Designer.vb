@@ -1,0 +1,9 @@
+Namespace My
+    Partial Friend Class MyApplication
+
+        <Global.System.Diagnostics.DebuggerStepThrough()> _
+        Protected Overrides Sub OnCreateMainForm()
+            Me.MainForm = Global.TorviBex.Form1
+        End Sub
+    End Class
+End Namespace
