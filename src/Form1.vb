@@ -93,13 +93,14 @@ Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Adds or removes the comment mark ' at the start of each selected line.
+    ''' Adds or removes the comment mark ' at the start of each selected line, and selects those
+    ''' lines again.
     ''' </summary>
     Private Sub CommentLines(Add As Boolean)
-        Dim first As Integer = RTB.GetLineFromCharIndex(RTB.SelectionStart)
-        Dim last As Integer = RTB.GetLineFromCharIndex(RTB.SelectionStart + RTB.SelectionLength)
         Dim lines() As String = RTB.Lines
-        For n As Integer = first To Math.Min(last, lines.Length - 1)
+        Dim first As Integer = RTB.GetLineFromCharIndex(RTB.SelectionStart)
+        Dim last As Integer = Math.Min(RTB.GetLineFromCharIndex(RTB.SelectionStart + RTB.SelectionLength), lines.Length - 1)
+        For n As Integer = first To last
             If Add Then
                 lines(n) = "'" & lines(n)
             ElseIf lines(n).StartsWith("'") Then
@@ -107,6 +108,7 @@ Public Class Form1
             End If
         Next
         RTB.Lines = lines
+        RTB.Select(RTB.GetFirstCharIndexFromLine(first), String.Join(vbLf, lines, first, last - first + 1).Length)
     End Sub
 
     Private Sub chk_GoToNextOccurrence_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chk_GoToNextOccurrence.Click

@@ -12,7 +12,7 @@ Module Module_SaveLoad
     ''' </summary>
     Friend EventsAreEnabled As Boolean = False
 
-    Private ReadOnly INI_PathAndName As String = Application.StartupPath & "\TorviBex.ini"
+    Private ReadOnly INI_PathAndName As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TorviBex.ini")
 
     ''' <summary>
     ''' Moves a form that lies outside the screen's working area back inside it.
