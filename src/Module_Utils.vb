@@ -89,7 +89,9 @@ Module Module_Utils
         Form_Input.Width = 580
         Form_Input.Height = 270
         Form_Input.chk_OpenDocsFolder.Size = New Size(180, Form_Input.chk_OpenDocsFolder.Height)
-        ' open form
+        ' open form. The form is reused, so the last choice is cleared first: closing it with the
+        ' window's close button then chooses nothing.
+        Form_Input.SelectedInput = ""
         Form_Input.ShowDialog(Form1)
 
         ' Use the input
@@ -194,7 +196,8 @@ Module Module_Utils
             Case Keys.PageUp, Keys.PageDown, Keys.Delete, Keys.Left, Keys.Up, Keys.Right, Keys.Down
                 e.SuppressKeyPress = False
             Case Else
-                Dim c As Char = Chr(e.KeyCode)
+                ' Numeric keypad digits count as the digits they show.
+                Dim c As Char = Chr(If(e.KeyCode >= Keys.NumPad0 AndAlso e.KeyCode <= Keys.NumPad9, e.KeyCode - Keys.NumPad0 + Keys.D0, e.KeyCode))
                 If Not My.Computer.Keyboard.CtrlKeyDown And Not Char.IsControl(c) And Not Char.IsDigit(c) And Not (e.KeyCode = Keys.OemMinus) And Not (e.KeyCode = Keys.OemPeriod) Then
                     e.SuppressKeyPress = True
                 End If

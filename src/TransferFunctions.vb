@@ -274,12 +274,14 @@ Module TransferFunctions
                                     v(n) = CShort(Slots.ReadSlot_NoNan(r.Slot + n))
                                     ' The whole block is written in one request, and only when at
                                     ' least one slot differs from what was last sent.
-                                    If v(n) <> r.OldValues(n) Then r.OldValues(n) = v(n) : AnyChange = True
+                                    If v(n) <> r.OldValues(n) Then AnyChange = True
                                     ' Checked inside the loops so a stop request does not wait for
                                     ' a long list to finish.
                                     If StopThreadFlag Then Exit Sub
                                 Next
-                                If AnyChange Then ModBus_WriteRegister(r.Device, r.Address, r.NumSlots, v)
+                                ' Recorded only once the write returns, so a write that throws is
+                                ' sent again next cycle.
+                                If AnyChange Then ModBus_WriteRegister(r.Device, r.Address, r.NumSlots, v) : r.OldValues = v
                         End Select
 
                     Case TransferTypes.ModbusToSlot

@@ -40,10 +40,11 @@ Public Class FormTests
     <Fact>
     Public Sub BaudRateBoxTakesDigitsOnly()
         Using f As New Form1
-            Dim digit As New KeyEventArgs(Keys.D5), letter As New KeyEventArgs(Keys.A)
+            Dim digit As New KeyEventArgs(Keys.D5), letter As New KeyEventArgs(Keys.A), keypad As New KeyEventArgs(Keys.NumPad5)
             Raise(f.cmb_BaudRate, "OnKeyDown", digit)
             Raise(f.cmb_BaudRate, "OnKeyDown", letter)
-            Assert.Equal({False, True}, {digit.SuppressKeyPress, letter.SuppressKeyPress})
+            Raise(f.cmb_BaudRate, "OnKeyDown", keypad)
+            Assert.Equal({False, True, False}, {digit.SuppressKeyPress, letter.SuppressKeyPress, keypad.SuppressKeyPress})
         End Using
     End Sub
 
@@ -54,6 +55,22 @@ Public Class FormTests
         HelpFile_PathAndName = ""
         Load_INI()
         Assert.Equal("/tmp/help.pdf", HelpFile_PathAndName)
+    End Sub
+
+    <Fact>
+    Public Sub HelpDialogClosedByItsWindowChoosesNothing()
+        ' The choice of an earlier showing, then the window closed as its close button does.
+        HelpFile_PathAndName = "/tmp/no_help.pdf"
+        Dim input As Form_Input = Global.My.MyProject.Forms.Form_Input
+        input.SelectedInput = "OpenFolder"
+        Dim closer As New Timer With {.Interval = 300}
+        AddHandler closer.Tick, Sub()
+                                    closer.Stop()
+                                    input.Close()
+                                End Sub
+        closer.Start()
+        OpenHelpFile()
+        Assert.Equal("", input.SelectedInput)
     End Sub
 
     <Fact>

@@ -1,6 +1,7 @@
 Imports System.IO
 Imports System.IO.MemoryMappedFiles
 Imports System.Reflection
+Imports System.Threading
 
 ''' <summary>
 ''' The script and its exchange cycle, through ReinitTransferLists and ReadWriteRegisters on the
@@ -54,6 +55,24 @@ Public Class TransferTests
             Assert.Equal(frames, CInt(PrivateField("ExchangedFrames")))
             Assert.Equal(received, ModBus.ReceivedPackets)
         Next
+    End Sub
+
+    <Fact>
+    Public Sub WriteCutByClosingThePortIsSentAgain()
+        Slots.WriteSlot(250, 3)
+        ReinitTransferLists({"slot 250 to mbus 9 40001"})
+        ' Device 9 does not answer, so the port is closed while the write waits for a reply.
+        Dim closer As New Thread(Sub()
+                                     Thread.Sleep(50)
+                                     ComPort.Close()
+                                 End Sub)
+        closer.Start()
+        ReadWriteRegisters()
+        closer.Join()
+        ComPort.Open()
+        Dim sent As Integer = ModBus.SentPackets
+        ReadWriteRegisters()
+        Assert.Equal(sent + 1, ModBus.SentPackets)
     End Sub
 
     <Fact>
