@@ -216,11 +216,9 @@ Module Module_Utils
                     Dim k As Integer
                     Dim CheckedText As String = ""
 
-                    If True Then
-                        For k = 0 To TextToPaste.Length - 1
-                            If Char.IsDigit(TextToPaste.Chars(k)) Then CheckedText += TextToPaste.Chars(k).ToString
-                        Next
-                    End If
+                    For k = 0 To TextToPaste.Length - 1
+                        If Char.IsDigit(TextToPaste.Chars(k)) Then CheckedText += TextToPaste.Chars(k).ToString
+                    Next
 
                     If CheckedText <> TextToPaste Then
                         'puts the accepted text into the text box

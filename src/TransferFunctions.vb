@@ -290,8 +290,7 @@ Module TransferFunctions
                             Case 1
                             Case 3
                             Case 4
-                                Dim v(r.NumSlots - 1) As Short
-                                v = ModBus_GetRegister(r.Device, r.Address, r.NumSlots)
+                                Dim v() As Short = ModBus_GetRegister(r.Device, r.Address, r.NumSlots)
                                 For n As Integer = 0 To r.NumSlots - 1
                                     Slots.WriteSlot(r.Slot + n, v(n))
                                     If StopThreadFlag Then Exit Sub
