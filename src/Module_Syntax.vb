@@ -23,7 +23,7 @@ Module Module_Syntax
 
     ' baudrateregister N
     Friend Function ValidLine_BaudRateRegister(laa As String()) As Boolean
-        Return IsNumberInRange(laa(1), 0, 65535)
+        Return IsNumberInRange(laa(1), 0, UShort.MaxValue)
     End Function
 
     Friend Function ValidSectionSelectionSlot(s As String) As Boolean
@@ -67,7 +67,7 @@ Module Module_Syntax
     ' Device 0..255. The address is a first digit 0, 1, 3 or 4 and a register number 1..65536, as
     ' DecodeAddress reads it.
     Private Function IsDeviceAndAddress(d As String, a As String) As Boolean
-        Return IsNumberInRange(d, 0, 255) AndAlso "0134".Contains(a(0)) AndAlso IsNumberInRange(a.Substring(1), 1, 65536)
+        Return IsNumberInRange(d, 0, Byte.MaxValue) AndAlso "0134".Contains(a(0)) AndAlso IsNumberInRange(a.Substring(1), 1, 65536)
     End Function
 
     Private Function IsSlot(s As String) As Boolean
